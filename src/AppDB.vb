@@ -20,6 +20,8 @@ Public Class AppDB
     ''' empty table while it is unset.
     ''' </summary>
     Private m_strCatalog As String = Nothing
+    Private m_strServer, m_strUser, m_strPwd As String
+    Private m_blnUseNT As Boolean
 
 #End Region
 
@@ -90,6 +92,44 @@ Public Class AppDB
                             "User ID=" & strUser & ";" & _
                             "Password=" & strPwd & ";"
             End If
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Each of these four rebuilds the connection string through SetConnectionString from the
+    ''' values given so far.
+    ''' </summary>
+    Public WriteOnly Property ServerName() As String
+        Set(ByVal Value As String)
+            m_strServer = Value
+            SetConnectionString(m_strServer, m_strUser, m_strPwd, m_blnUseNT) = Nothing
+        End Set
+    End Property
+
+    Public WriteOnly Property UserName() As String
+        Set(ByVal Value As String)
+            m_strUser = Value
+            SetConnectionString(m_strServer, m_strUser, m_strPwd, m_blnUseNT) = Nothing
+        End Set
+    End Property
+
+    Public WriteOnly Property Password() As String
+        Set(ByVal Value As String)
+            m_strPwd = Value
+            SetConnectionString(m_strServer, m_strUser, m_strPwd, m_blnUseNT) = Nothing
+        End Set
+    End Property
+
+    Public WriteOnly Property UseNT() As Boolean
+        Set(ByVal Value As Boolean)
+            m_blnUseNT = Value
+            SetConnectionString(m_strServer, m_strUser, m_strPwd, m_blnUseNT) = Nothing
+        End Set
+    End Property
+
+    Public WriteOnly Property DatabaseName() As String
+        Set(ByVal Value As String)
+            SetCatalog = Value
         End Set
     End Property
 

@@ -1,4 +1,4 @@
-Partial Class frm_HelpStartup
+Partial Class frmHelp
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -17,9 +17,28 @@ Partial Class frm_HelpStartup
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
+    Friend WithEvents lnkbHelp As System.Windows.Forms.LinkLabel
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         components = New System.ComponentModel.Container()
-        Me.Text = "frm_HelpStartup"
+        Me.lnkbHelp = New System.Windows.Forms.LinkLabel()
+        Me.SuspendLayout()
+        '
+        'lnkbHelp
+        '
+        Me.lnkbHelp.Location = New System.Drawing.Point(16, 16)
+        Me.lnkbHelp.Name = "lnkbHelp"
+        Me.lnkbHelp.Size = New System.Drawing.Size(288, 23)
+        Me.lnkbHelp.TabIndex = 0
+        Me.lnkbHelp.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        '
+        'frmHelp
+        '
+        Me.ClientSize = New System.Drawing.Size(318, 56)
+        Me.Controls.Add(Me.lnkbHelp)
+        Me.Name = "Help"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Help"
+        Me.ResumeLayout(False)
     End Sub
 
 End Class
