@@ -29,6 +29,8 @@ Public Class frmMain
     Dim Globals As New Globals
     Dim IsRegistered As Boolean = False
     Dim GoodNorthwind As Boolean = True
+    ' The item whose check lstTables_ItemCheck refused; Mono's ListView checks it all the same.
+    Dim RefusedItem As ListViewItem = Nothing
 #End Region
 
 #Region "Form and Global Setting Events"
@@ -638,6 +640,9 @@ Public Class frmMain
     ''' DemoTableCount rows can be checked.
     ''' </summary>
     Private Sub lstTables_ItemCheck(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles lstTables.ItemCheck
+        ' The refused item being unchecked again by lstTables_ItemChecked.
+        If e.NewValue = CheckState.Unchecked And Not IsNothing(RefusedItem) Then Exit Sub
+        RefusedItem = Nothing
         If IsRegistered = False Then
             If CStr(cmbCatalogs.SelectedValue).ToUpper = "NORTHWIND" Then
                 GoodNorthwind = True
@@ -675,6 +680,7 @@ Public Class frmMain
                     ' Setting NewValue to 0, which is Unchecked, cancels the check the user
                     ' attempted.
                     e.NewValue = 0
+                    RefusedItem = lstTables.Items(e.Index)
                     Exit Sub
                 End If
 
@@ -682,9 +688,19 @@ Public Class frmMain
                 If e.Index > Globals.DemoTableCount - 1 Then
                     MsgBox("You can only select the top " & Globals.DemoTableCount.ToString & " tables until you register your copy!" & vbCrLf & " Register your copy via Menu, Help/Register" & vbCrLf, MsgBoxStyle.Critical, "Un-Registered!")
                     e.NewValue = 0
+                    RefusedItem = lstTables.Items(e.Index)
                 End If
             End If
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Where the list checks an item whose check was refused, it is unchecked again, so the demo
+    ''' limit holds there too.
+    ''' </summary>
+    Private Sub lstTables_ItemChecked(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckedEventArgs) Handles lstTables.ItemChecked
+        If e.Item Is RefusedItem And e.Item.Checked Then e.Item.Checked = False
+        RefusedItem = Nothing
     End Sub
 
     Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

@@ -36,6 +36,7 @@ Public Class ServiceStandIn
 
     Public Sub Start(ByVal port As Integer)
         m_Listener = New TcpListener(IPAddress.Loopback, port)
+        m_Listener.Server.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, True)
         m_Listener.Start()
         Dim worker As New Threading.Thread(AddressOf Listen)
         worker.IsBackground = True
