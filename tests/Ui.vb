@@ -110,7 +110,7 @@ Public Module Ui
     End Function
 
     Public Function Lines(ByVal text As String) As String
-        Return text.Replace(vbCrLf, vbLf)
+        Return text.Replace(vbCrLf, vbLf).Replace(vbCr, vbLf)
     End Function
 
 End Module
