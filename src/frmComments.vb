@@ -55,10 +55,20 @@ Public Class frmComments
         Me.Close()
     End Sub
 
+    ''' <summary>
+    ''' The main window this form was handed is closed once this dialog has ended, after the
+    ''' window's own Closing handler that showed it has returned; a Close from inside that handler
+    ''' is not taken everywhere (Mono disposes the window without raising Closing again).
+    ''' </summary>
     Private Sub frmComments_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
-        If Not IsNothing(frmMainMDI) Then
-            frmMainMDI.Close()
-        End If
+        If IsNothing(frmMainMDI) Then Exit Sub
+        Dim closer As New Timer With {.Interval = 100}
+        AddHandler closer.Tick, Sub()
+                                    If Me.Modal Then Exit Sub
+                                    closer.Dispose()
+                                    frmMainMDI.Close()
+                                End Sub
+        closer.Start()
     End Sub
 
 End Class

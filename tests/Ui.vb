@@ -46,7 +46,8 @@ Public Module Ui
                     seen.Add(f.Text & "|" & If(field Is Nothing, "", CStr(field.GetValue(f))))
                     If prepare IsNot Nothing Then prepare(f)
                     Dim button As Button = If(pending.Count > 0, FindButton(f, pending.Dequeue), Nothing)
-                    If button Is Nothing Then f.Close() Else button.PerformClick()
+                    ' Pressed once the timer returns, so a dialog the press opens is answered too.
+                    f.BeginInvoke(Sub() If button Is Nothing Then f.Close() Else button.PerformClick())
                 Next
             End Sub
         timer.Start()
