@@ -57,11 +57,12 @@ Public Class frmMain
             ' Mid drops the drive letter and colon. A result whose only backslash is at index 0
             ' means the startup folder sits directly under the drive root. "C:\Tools" gives
             ' "C:\Tools\Output\", while "C:\Tools\bin" takes the parent and gives
-            ' "C:\Tools\Output\".
+            ' "C:\Tools\Output\". The parent is cut at the platform's own separator, so a path
+            ' without backslashes keeps it too.
             If Mid(Application.StartupPath, 3).LastIndexOf("\") = 0 Then
                 Me.txtOutputDir.Text = Application.StartupPath & "\" & "Output\"
             Else
-                Me.txtOutputDir.Text = Mid(Application.StartupPath, 1, Application.StartupPath.LastIndexOf("\") + 1) & "Output\"
+                Me.txtOutputDir.Text = Mid(Application.StartupPath, 1, Application.StartupPath.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1) & "Output\"
             End If
 
             ' Store the default so later loads read it from the registry.

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports Microsoft.Win32
 
 ''' <summary>
 ''' The SQL Server jobs through the connect dialog and the main form, on the test servers.
@@ -158,8 +159,12 @@ Public Class SqlServerTests
     End Sub
 
     <Fact>
-    Public Sub BrowseKeepsTheChosenOutputFolderForTheNextStart()
+    Public Sub OutputFolderDefaultsBesideTheProgramsFolderAndBrowseKeepsTheChosenOne()
+        Dim version As String = Application.ProductVersion.Split("."c)(0) & ".0"
+        Registry.LocalMachine.CreateSubKey("Software\QualaRex\JalnoZo\" & version & "\Output\").SetValue("Value", "")
         Dim main As frmMain = OpenDatabase("Store")
+        Assert.Equal(Path.GetDirectoryName(Application.StartupPath) & "/Output\", main.txtOutputDir.Text)
+        Assert.True(Directory.Exists(Path.Combine(Path.GetDirectoryName(Application.StartupPath), "Output")))
         Dim folder As String = Path.GetTempPath.TrimEnd("/"c)
         main.FolderBrowserDialog1.SelectedPath = folder
         Answering(Sub() main.btnBrowse.PerformClick())
