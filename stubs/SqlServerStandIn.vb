@@ -271,16 +271,17 @@ Namespace Global.System.Data.OleDb
     End Class
 
     Public Class OleDbParameter
-        Public Property ParameterName As String
-        Public Property OleDbType As OleDbType
         Public Property Value As Object
     End Class
 
     Public Class OleDbParameterCollection
         Private m_Items As New List(Of OleDbParameter)
 
+        ''' <summary>
+        ''' The stand-in binds parameters by position, as OLE DB does, so only the value is kept.
+        ''' </summary>
         Public Function Add(ByVal parameterName As String, ByVal oleDbType As OleDbType) As OleDbParameter
-            Dim parameter As New OleDbParameter With {.ParameterName = parameterName, .OleDbType = oleDbType}
+            Dim parameter As New OleDbParameter
             m_Items.Add(parameter)
             Return parameter
         End Function
