@@ -2,13 +2,14 @@ Imports System.Data.SqlClient
 
 ''' <summary>
 ''' Runs stored procedures for the classes that JalnoZo scripts. A call whose command has a
-''' connection runs on it; otherwise it opens one of its own from ConnectionString.
+''' connection runs on it; otherwise it opens one of its own from ConnectionString, which a
+''' program sets once for all the generated classes.
 ''' </summary>
 Public Class SQLServer
 
-    Private m_ConnectionString As String
+    Private Shared m_ConnectionString As String
 
-    Public Property ConnectionString() As String
+    Public Shared Property ConnectionString() As String
         Get
             Return m_ConnectionString
         End Get

@@ -141,7 +141,7 @@ Public Class SqlServerTests
     End Sub
 
     <Fact>
-    Public Sub ScriptClassObjectsWritesAClassPerTableAndSQLServerThatCompileTogether()
+    Public Sub ScriptClassObjectsWritesAClassPerTableAndSQLServerThatCompileAndReachTheServer()
         Dim main As frmMain = OpenDatabase("Store")
         Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString)).FullName
         main.txtOutputDir.Text = folder
@@ -155,7 +155,9 @@ Public Class SqlServerTests
             Assert.Equal(resource.ReadToEnd, File.ReadAllText(Path.Combine(folder, "SQLServer.vb")))
         End Using
         Assert.Contains("Public Overloads Function InsertOrders(ByVal [CustomerID] As Integer, _", File.ReadAllText(Path.Combine(folder, "Orders.vb")))
-        Assert.Equal("", Compiler.Compile(Directory.GetFiles(folder)))
+        Dim library As Reflection.Assembly = Compiler.Compile(Directory.GetFiles(folder))
+        library.GetType("SQLServer").GetProperty("ConnectionString").SetValue(Nothing, "Data Source=localhost,1;User ID=x;Password=y;Connect Timeout=3")
+        Assert.Throws(Of SqlClient.SqlException)(Sub() CallByName(Activator.CreateInstance(library.GetType("Orders")), "GetOrders", CallType.Method))
     End Sub
 
     <Fact>
