@@ -46,7 +46,7 @@ Public Class About
     End Sub
 
     Private Sub lnkbHome_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkbHome.LinkClicked
-        System.Diagnostics.Process.Start(Globals.HomePage)
+        Globals.OpenPage(Globals.HomePage)
     End Sub
 
     Private Sub About_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave

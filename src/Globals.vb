@@ -21,6 +21,18 @@ Public Class Globals
         End Get
     End Property
 
+    ''' <summary>
+    ''' Opens a page in the browser. On Unix it goes to xdg-open, since Mono no longer hands a URL
+    ''' given to Process.Start to the desktop.
+    ''' </summary>
+    Public Sub OpenPage(ByVal URL As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", """" & URL & """")
+        Else
+            Process.Start(URL)
+        End If
+    End Sub
+
     Public ReadOnly Property ProductName() As String
         Get
             Return Application.ProductName

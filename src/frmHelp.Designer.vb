@@ -29,7 +29,6 @@ Partial Class frmHelp
         Me.lnkbHelp.Name = "lnkbHelp"
         Me.lnkbHelp.Size = New System.Drawing.Size(288, 23)
         Me.lnkbHelp.TabIndex = 0
-        Me.lnkbHelp.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
         'frmHelp
         '

@@ -20,7 +20,7 @@ Public Class frmHelp
     End Sub
 
     Private Sub lnkbHelp_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkbHelp.LinkClicked
-        System.Diagnostics.Process.Start(Globals.HelpLink)
+        Globals.OpenPage(Globals.HelpLink)
     End Sub
 
 End Class

@@ -564,7 +564,7 @@ Public Class frmMain
     End Sub
 
     Private Sub rtbResults_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkClickedEventArgs) Handles rtbResults.LinkClicked
-        System.Diagnostics.Process.Start(e.LinkText)
+        Globals.OpenPage(e.LinkText)
     End Sub
 
 #End Region

@@ -87,7 +87,7 @@ Public Class frmRegister
         ' breaking the query string.
         Dim K As String = RegistrationKey & Globals.CreateHash(RegistrationKey, "REGISTRATION_HASH_KEY")
         K = HttpUtility.UrlEncode(K)
-        Process.Start(URL & "?K=" & K)
+        Globals.OpenPage(URL & "?K=" & K)
     End Sub
 
     ''' <summary>

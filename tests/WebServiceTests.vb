@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports Microsoft.Win32
 
 ''' <summary>
@@ -31,6 +32,52 @@ Public Class WebServiceTests
         register.txtActivationKey.Text = key
         Return Answering(Sub() register.btnActivate.PerformClick()).Single
     End Function
+
+    Private Shared Sub ClickLink(ByVal control As Control, ByVal e As EventArgs)
+        control.GetType.GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {e})
+    End Sub
+
+    <Fact>
+    Public Sub EachLinkHandsItsPageToXdgOpenAndTheProgramGoesOn()
+        Dim folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString)).FullName
+        Dim opened As String = IO.Path.Combine(folder, "opened")
+        IO.File.WriteAllText(IO.Path.Combine(folder, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & opened & """" & vbLf)
+        Process.Start("chmod", "+x """ & folder & "/xdg-open""").WaitForExit()
+        Dim path As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", folder & ":" & path)
+        Try
+            Dim main As frmMain = OpenDatabase("Store")
+            Dim mdi As frmMainMDI = OpenForm(Of frmMainMDI)()
+            mdi.MenuItemOnlineHelp.PerformClick()
+            Dim help As frmHelp = CType(mdi.MdiChildren.Single(Function(f) TypeOf f Is frmHelp), frmHelp)
+            ClickLink(help.lnkbHelp, New LinkLabelLinkClickedEventArgs(help.lnkbHelp.Links(0)))
+            mdi.MenuItemAbout.PerformClick()
+            Dim about As About = CType(mdi.MdiChildren.Single(Function(f) TypeOf f Is About), About)
+            ClickLink(about.lnkbHome, New LinkLabelLinkClickedEventArgs(about.lnkbHome.Links(0)))
+            mdi.MenuItemRegister.PerformClick()
+            Dim register As frmRegister = CType(mdi.MdiChildren.Single(Function(f) TypeOf f Is frmRegister), frmRegister)
+            register.btnRegister.PerformClick()
+            main.lstTables.Items(0).Checked = True
+            main.chkbSelect.Checked = True
+            Answering(Sub() main.btnRun.PerformClick())
+            Dim link As String = Text.RegularExpressions.Regex.Match(main.rtbResults.Text, "http://\S+").Value
+            ClickLink(main.rtbResults, New LinkClickedEventArgs(link))
+
+            For i As Integer = 1 To 50
+                If IO.File.Exists(opened) AndAlso IO.File.ReadAllLines(opened).Length = 4 Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Dim pages As String() = IO.File.ReadAllLines(opened)
+            Dim g As New Globals
+            Dim key As String = register.txtRegistrationKey.Text
+            Dim K As String = pages(2).Substring(pages(2).IndexOf("=") + 1)
+            Assert.Equal({g.HelpLink, g.HomePage, g.Register & "?K=" & K, link}, pages)
+            Assert.Equal(key & g.CreateHash(key, "REGISTRATION_HASH_KEY"), Uri.UnescapeDataString(K))
+            Assert.True(mdi.Visible)
+        Finally
+            Environment.SetEnvironmentVariable("PATH", path)
+        End Try
+    End Sub
 
     <Fact>
     Public Sub RegisterShowsThisMachinesKeyAndTheServiceRefusesTheActivationKey()
