@@ -280,10 +280,10 @@ Public Class ClassObject
         bStart = True
 
 
-        ClassDesc.Append("<System.ComponentModel.DataObjectMethod(ComponentModel.DataObjectMethodType.Delete)> _" & Chr(13) & Chr(10))
         ' Comparing with Nothing is false for both Nothing and "", so a table without primary keys
         ' gets a comment instead of a function.
         If strPKeys <> Nothing Then
+            ClassDesc.Append("<System.ComponentModel.DataObjectMethod(ComponentModel.DataObjectMethodType.Delete)> _" & Chr(13) & Chr(10))
             ClassDesc.Append(vbTab & "Public Overloads Function " & name & strPKeys & "(")
 
             For i = 0 To dtPKeys.Rows.Count - 1

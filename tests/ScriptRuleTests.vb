@@ -68,7 +68,9 @@ Public Class ScriptRuleTests
         Assert.Equal("", sp.ScriptUpdateSP(count).ToString & sp.ScriptDeleteSP(count).ToString)
         Assert.Contains("CREATE PROCEDURE [dbo].[GetNotes]", sp.ScriptSelectSP(count).ToString)
         Assert.Equal(1, count)
-        Assert.Contains("' No Primary key on table, unable to create Delete SP or Delete Functions", ClassText("Notes", ClassObject.ClassType.Delete))
+        Dim delete As String = ClassText("Notes", ClassObject.ClassType.Delete)
+        Assert.Contains("' No Primary key on table, unable to create Delete SP or Delete Functions", delete)
+        Assert.DoesNotContain("DataObjectMethodType.Delete", delete)
     End Sub
 
     <Fact>
