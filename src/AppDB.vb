@@ -371,10 +371,10 @@ Public Class AppDB
         "WHEN 'int' then 'int' " & _
         "WHEN 'money' then 'money' " & _
         "WHEN 'smallmoney' then 'smallmoney' " & _
-        "WHEN 'numeric' then 'numeric' " & _
+        "WHEN 'numeric' then 'numeric(' + RTRIM(CONVERT(char(20),SYSCOLUMNS.XPREC)) + ',' + RTRIM(CONVERT(char(20), SYSCOLUMNS.XSCALE)) + ')' " & _
         "WHEN 'varchar' then 'varchar(' + CASE WHEN SYSCOLUMNS.LENGTH = -1 THEN 'MAX' ELSE RTRIM(CONVERT(char(20), SYSCOLUMNS.LENGTH)) END + ')' " & _
         "WHEN 'smallint' then 'smallint' " & _
-        "WHEN 'nvarchar' then 'nvarchar(' + CASE WHEN SYSCOLUMNS.LENGTH = -1 THEN 'MAX' ELSE RTRIM(CONVERT(char(20), SYSCOLUMNS.LENGTH)) END + ')' " & _
+        "WHEN 'nvarchar' then 'nvarchar(' + CASE WHEN SYSCOLUMNS.LENGTH = -1 THEN 'MAX' ELSE RTRIM(CONVERT(char(20), SYSCOLUMNS.PREC)) END + ')' " & _
         "WHEN 'sysname' then 'sysname' " & _
         "WHEN 'tinyint' then 'tinyint' " & _
         "WHEN 'text' then 'text' " & _
@@ -456,10 +456,10 @@ Public Class AppDB
         "WHEN 'int' then 'int' " & _
         "WHEN 'money' then 'money' " & _
         "WHEN 'smallmoney' then 'smallmoney' " & _
-        "WHEN 'numeric' then 'numeric' " & _
+        "WHEN 'numeric' then 'numeric(' + RTRIM(CONVERT(char(20),SYSCOLUMNS.XPREC)) + ',' + RTRIM(CONVERT(char(20), SYSCOLUMNS.XSCALE)) + ')' " & _
         "WHEN 'varchar' then 'varchar(' + CASE WHEN SYSCOLUMNS.LENGTH = -1 THEN 'MAX' ELSE RTRIM(CONVERT(char(20), SYSCOLUMNS.LENGTH)) END + ')' " & _
         "WHEN 'smallint' then 'smallint' " & _
-        "WHEN 'nvarchar' then 'nvarchar(' + CASE WHEN SYSCOLUMNS.LENGTH = -1 THEN 'MAX' ELSE RTRIM(CONVERT(char(20), SYSCOLUMNS.LENGTH)) END + ')' " & _
+        "WHEN 'nvarchar' then 'nvarchar(' + CASE WHEN SYSCOLUMNS.LENGTH = -1 THEN 'MAX' ELSE RTRIM(CONVERT(char(20), SYSCOLUMNS.PREC)) END + ')' " & _
         "WHEN 'sysname' then 'sysname' " & _
         "WHEN 'tinyint' then 'tinyint' " & _
         "WHEN 'text' then 'text' " & _
@@ -469,7 +469,7 @@ Public Class AppDB
         "WHEN 'timestamp' then 'timestamp' " & _
         "WHEN 'uniqueidentifier' then 'uniqueidentifier' " & _
         "WHEN 'varbinary' then 'varbinary' " & _
-        "WHEN 'nchar' then 'Nchar(' + RTRIM(CONVERT(char(20), SYSCOLUMNS.LENGTH)) + ')' " & _
+        "WHEN 'nchar' then 'Nchar(' + RTRIM(CONVERT(char(20), SYSCOLUMNS.PREC)) + ')' " & _
         "End " & _
         "FROM SYSCOLUMNS " & _
         "Join Sysobjects On Sysobjects.id = Syscolumns.id " & _

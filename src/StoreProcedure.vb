@@ -194,7 +194,7 @@ Public Class StoreProcedure
                 ' own here, because the key lookup procedure above already takes it.
                 If dvPK.Count = 0 Then
                     SPCount = SPCount + 1
-                    sb.Append(CreateSP("Get" & tblname & "_" & CStr(dvFK(row2)("FK_COLUMN_NAME"))))
+                    sb.Append(CreateSP("Get" & tblname & "_" & CStr(dvFK(row2)("FK_COLUMN_NAME")).Replace(" ", "")))
                     dvTemp2 = New DataView(dtColumns)
                     dvTemp2.RowFilter = "NAME = '" & CStr(dvFK(row2)("FK_COLUMN_NAME")) & "'"
                     If dvTemp2.Count > 0 Then
@@ -207,7 +207,7 @@ Public Class StoreProcedure
                     sb.Append("FROM [" & SchemaName & "].[" & tblname & "]" & vbNewLine)
                     sb.Append("WHERE [" & CStr(dvTemp2(0).Item("NAME")) & "]=@" & CStr(dvTemp2(0).Item("NAME")).Replace(" ", "") & vbNewLine)
                     sb.Append("GO" & vbNewLine & vbNewLine)
-                    sb.Append(GrantExececute("Get" & tblname & "_" & CStr(dvFK(row2)("FK_COLUMN_NAME")), User))
+                    sb.Append(GrantExececute("Get" & tblname & "_" & CStr(dvFK(row2)("FK_COLUMN_NAME")).Replace(" ", ""), User))
                 End If
             Next
         End If

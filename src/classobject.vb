@@ -86,7 +86,7 @@ Public Class ClassObject
                 ClassText.Append(ScriptFunction("Get" & tblname, ClassObject.ClassType.SelectGet, "NOCOLS"))
                 ' single key select
                 For Each Key In dtPKeys.Rows
-                    ClassText.Append(ScriptFunction("Get" & tblname & "_" & CStr(Key("COLUMN_NAME")), ClassObject.ClassType.SelectGet, CStr(Key("COLUMN_NAME"))))
+                    ClassText.Append(ScriptFunction("Get" & tblname & "_" & CStr(Key("COLUMN_NAME")).Replace(" ", ""), ClassObject.ClassType.SelectGet, CStr(Key("COLUMN_NAME"))))
                 Next
 
                 'foreign key selects
@@ -103,7 +103,7 @@ Public Class ClassObject
                         ' select above. Only the remaining ones get their own Get function.
                         If FKeyFind.Count = 0 Then
                             ' didn't find a PK associated, must be a FK and not a PK in this table
-                            ClassText.Append(ScriptFunction("Get" & tblname & "_" & CStr(FKeys(i)("FK_COLUMN_NAME")), ClassObject.ClassType.SelectGet, CStr(FKeys(i)("FK_COLUMN_NAME"))))
+                            ClassText.Append(ScriptFunction("Get" & tblname & "_" & CStr(FKeys(i)("FK_COLUMN_NAME")).Replace(" ", ""), ClassObject.ClassType.SelectGet, CStr(FKeys(i)("FK_COLUMN_NAME"))))
                         End If
                     Next
                 End If
@@ -416,8 +416,8 @@ Public Class ClassObject
                 Return "Integer"
             Case "BIGINT"
                 Return "Int64"
-            Case "BIGINT", "NUMERIC", "REAL"
-                Return "Int64"
+            Case "NUMERIC", "REAL"
+                Return "Decimal"
             Case "DECIMAL", "SMALLMONEY", "MONEY", "FLOAT"
                 Return "Decimal"
             Case "DATETIME", "SMALLDATETIME"
@@ -433,7 +433,7 @@ Public Class ClassObject
             Case "UNIQUEIDENTIFIER"
                 Return "System.Guid"
             Case "IMAGE"
-                Return "System.Drawing.Image"
+                Return "Byte()"
             Case "SQL_VARIANT"
                 Return "VariantType"
             Case Else
@@ -451,7 +451,7 @@ Public Class ClassObject
 
         Select Case Type.ToUpper
             Case "NUMERIC"
-                Return "BigInt"
+                Return "Decimal"
             Case "SQL_VARIANT"
                 Return "Variant"
             Case Else

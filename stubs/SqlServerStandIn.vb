@@ -215,18 +215,16 @@ Namespace Global.System.Data.OleDb
                     row("ISNULLABLE") = StandInServer.Number(c, "Nullable")
                     row("ISCOMPUTED") = StandInServer.Number(c, "Computed")
                     row("TYPE") = type
-                    ' TYPELENGTH as the queries' CASE builds it; the one-table query takes an
-                    ' nchar's length in characters (PREC), the whole-database one in bytes.
-                    Select Case type
-                        Case "char", "varchar", "nvarchar"
-                            row("TYPELENGTH") = type & "(" & If(length = -1, "MAX", CStr(length)) & ")"
-                        Case "decimal"
-                            row("TYPELENGTH") = "decimal(" & prec & "," & scale & ")"
-                        Case "nchar"
-                            row("TYPELENGTH") = "Nchar(" & If(whole, length, length \ 2) & ")"
-                        Case "bigint", "binary", "bit", "datetime", "smalldatetime", "float", "image", "int", "money", "smallmoney", "numeric", "smallint", "sysname", "tinyint", "text", "ntext", "real", "sql_variant", "timestamp", "uniqueidentifier", "varbinary"
-                            row("TYPELENGTH") = type
-                    End Select
+                    ' TYPELENGTH as the query's CASE builds it: the type's branch, with its MAX test
+                    ' decided and each column's value in place of its conversion to text. PREC is a
+                    ' character type's length in characters, else the precision.
+                    Dim branch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(sql, "WHEN '" & type & "' then (.*?) ?(WHEN '|End )")
+                    If branch.Success Then
+                        Dim values As New Dictionary(Of String, Integer) From {{"LENGTH", length}, {"PREC", If(type.EndsWith("char"), If(type.StartsWith("n"), length \ 2, length), prec)}, {"XPREC", prec}, {"XSCALE", scale}}
+                        Dim declared As String = System.Text.RegularExpressions.Regex.Replace(branch.Groups(1).Value, "CASE WHEN SYSCOLUMNS.LENGTH = -1 THEN ('MAX') ELSE (.*?) END", If(length = -1, "$1", "$2"))
+                        declared = System.Text.RegularExpressions.Regex.Replace(declared, "RTRIM\(CONVERT\(char\(20\), ?SYSCOLUMNS\.(\w+)\)\)", Function(m) "'" & values(m.Groups(1).Value) & "'")
+                        row("TYPELENGTH") = declared.Replace("' + '", "").Trim("'"c)
+                    End If
                     dt.Rows.Add(row)
                 Next
             Next

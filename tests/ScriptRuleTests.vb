@@ -24,12 +24,13 @@ Public Class ScriptRuleTests
     <Fact>
     Public Sub ParameterTypesFollowEachColumnsTypeLength()
         Dim insert As String = Lines(Procedures("Customers").ScriptInsertSP(0).ToString)
-        Assert.Matches("@Name\t+nvarchar\(100\),", insert)
+        Assert.Matches("@Name\t+nvarchar\(50\),", insert)
         Assert.Matches("@Code\t+Nchar\(5\),", insert)
         Assert.Matches("@Email\t+varchar\(MAX\) = null,", insert)
         Assert.Matches("@Born\t+ = null\n", insert)
         Assert.Matches("@Total\t+decimal\(10,2\)", Lines(Procedures("Orders").ScriptInsertSP(0).ToString))
-        Assert.Matches("@Sku\t+char\(8\),\n@Qty\t+smallint\n", Lines(Procedures("OrderLines").ScriptInsertSP(0).ToString))
+        Assert.Matches("@Price\t+numeric\(10,2\),\n@Photo\t+image,\n@Sku\t+char\(8\),\n@Qty\t+smallint\n", Lines(Procedures("OrderLines").ScriptInsertSP(0).ToString))
+        Assert.Equal({"Nchar(5)", "nvarchar(50)"}, DB.GetColumns_DBName("Store").Select("TABLE_NAME = 'Customers' AND TYPE LIKE 'n%'", "NAME").Select(Function(r) CStr(r("TYPELENGTH"))))
     End Sub
 
     <Fact>
@@ -38,7 +39,7 @@ Public Class ScriptRuleTests
         Dim insert As String = Lines(Procedures("Orders").ScriptInsertSP(count).ToString)
         Assert.Equal(1, count)
         Assert.Matches("^CREATE PROCEDURE \[dbo\]\.\[InsertOrders\]\n@OrderID\t+int OUTPUT,\n@CustomerID", insert)
-        Assert.Contains("INSERT INTO [dbo].[Orders]" & vbLf & vbTab & "([CustomerID]," & vbLf & vbTab & "[Total])" & vbLf & "VALUES (@CustomerID," & vbLf & vbTab & "@Total)" & vbLf & "SET @OrderID=(SELECT SCOPE_IDENTITY())", insert)
+        Assert.Contains("INSERT INTO [dbo].[Orders]" & vbLf & vbTab & "([Customer ID]," & vbLf & vbTab & "[Total])" & vbLf & "VALUES (@CustomerID," & vbLf & vbTab & "@Total)" & vbLf & "SET @OrderID=(SELECT SCOPE_IDENTITY())", insert)
         Assert.Contains("Parm.Direction = ParameterDirection.Output", ClassText("Orders", ClassObject.ClassType.Insert))
     End Sub
 
@@ -47,8 +48,8 @@ Public Class ScriptRuleTests
         Dim sp As StoreProcedure = Procedures("OrderLines")
         Dim update As String = Lines(sp.ScriptUpdateSP(0).ToString)
         Assert.StartsWith("CREATE PROCEDURE [dbo].[UpdateOrderLines_OrderID_LineNo]", update)
-        Assert.Contains("WHERE [OrderID]=@OrderID" & vbLf & "  AND [LineNo]=@LineNo", update)
-        Assert.Contains("WHERE [OrderID]=@OrderID" & vbLf & "  AND [LineNo]=@LineNo", Lines(sp.ScriptDeleteSP(0).ToString))
+        Assert.Contains("WHERE [OrderID]=@OrderID" & vbLf & "  AND [Line No]=@LineNo", update)
+        Assert.Contains("WHERE [OrderID]=@OrderID" & vbLf & "  AND [Line No]=@LineNo", Lines(sp.ScriptDeleteSP(0).ToString))
         Assert.Contains("Public Overloads Function DeleteOrderLines_OrderID_LineNo(ByVal [OrderID] As Integer, _", ClassText("OrderLines", ClassObject.ClassType.Delete))
     End Sub
 

@@ -158,6 +158,11 @@ Public Class SqlServerTests
         Dim library As Reflection.Assembly = Compiler.Compile(Directory.GetFiles(folder))
         library.GetType("SQLServer").GetProperty("ConnectionString").SetValue(Nothing, "Data Source=localhost,1;User ID=x;Password=y;Connect Timeout=3")
         Assert.Throws(Of SqlClient.SqlException)(Sub() CallByName(Activator.CreateInstance(library.GetType("Orders")), "GetOrders", CallType.Method))
+        Dim orderLines As Object = Activator.CreateInstance(library.GetType("OrderLines"))
+        Assert.Throws(Of SqlClient.SqlException)(Sub() CallByName(orderLines, "InsertOrderLines", CallType.Method, 1, 2, 1.5D, 2.25D, New Byte() {1}, "SKU", 3))
+        Dim parms As SqlClient.SqlParameterCollection = CType(orderLines.GetType.GetField("objParms", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(orderLines), SqlClient.SqlParameterCollection)
+        Assert.Equal(Of Object)(1.5D, parms("@Weight").Value)
+        Assert.Equal(SqlDbType.Decimal, parms("@Price").SqlDbType)
     End Sub
 
     <Fact>
