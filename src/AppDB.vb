@@ -141,8 +141,7 @@ Public Class AppDB
 
     ''' <summary>
     ''' This does not use m_strConnectionString or m_strCatalog; it builds its own SQL-login
-    ''' connection from the arguments. An OleDbException is swallowed, so a failed open returns an
-    ''' empty list instead of raising.
+    ''' connection from the arguments. An OleDbException is raised to the caller.
     ''' </summary>
     Public Function LoadUserTables_Schema( _
         ByVal strServer As String, _
@@ -182,7 +181,7 @@ Public Class AppDB
                 m_lstTableNames.Add(r("TABLE_NAME"))
             Next
         Catch ex As OleDbException
-
+            Throw ex
         End Try
         Return m_lstTableNames
 

@@ -49,7 +49,7 @@ Public Class frmMain
         If IsNothing(OutKey) Then
             ' Create the key, reopen it writable and seed an empty Value, so the GetValue call
             ' below never meets a missing value on first run.
-            Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\QualaRex\JalnoZo\" & KeyValue & "\Output\")
+            Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\QualaRex\JalnoZo\" & KeyValue & "\Output\").Close()
             OutKey = Registry.LocalMachine.OpenSubKey("Software\QualaRex\JalnoZo\" & KeyValue & "\Output\", True)
             OutKey.SetValue("Value", "")
         End If
@@ -70,6 +70,7 @@ Public Class frmMain
         Else
             Me.txtOutputDir.Text = OutKey.GetValue("Value").ToString
         End If
+        OutKey.Close()
         Dir = New DirectoryInfo(Me.txtOutputDir.Text)
         If Not (Dir.Exists) Then
             Try
@@ -333,6 +334,7 @@ Public Class frmMain
                 PrimaryKeys = DB.GetPrimaryKeys(TableName)
             Catch ex As Exception
                 MsgBox(ex.Message)
+                Continue For
             End Try
 
             ' Foreign keys are fetched once per catalog and shared by every table in the run.
@@ -342,6 +344,7 @@ Public Class frmMain
                     ForeignKeys = DB.GetForeignKeys()
                 Catch ex As Exception
                     MsgBox(ex.Message)
+                    Continue For
                 End Try
             End If
 
@@ -349,6 +352,7 @@ Public Class frmMain
                 Columns = DB.GetColumns_TblName(TableName)
             Catch ex As Exception
                 MsgBox(ex.Message)
+                Continue For
             End Try
 
             Dim SP As New StoreProcedure(cmbCatalogs.SelectedValue, m_ConnectionString, Table, TableName, PrimaryKeys, ForeignKeys, Columns, Me.cmbUsers.Text, UpdateOnTimeStamp, txtSPPrefix.Text)
@@ -408,6 +412,7 @@ Public Class frmMain
                 rtbClass.Text = SCC.ToString
 
                 iNumberOfLinesInClass += rtbClass.Lines.Length
+                rtbClass.Dispose()
 
             End If
         Next
@@ -509,6 +514,7 @@ Public Class frmMain
         FileOpen(1, Me.txtOutputDir.Text & "SQLServer.vb", OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
         FilePut(1, strM.ReadToEnd)
         FileClose(1)
+        strM.Close()
 
     End Sub
 
@@ -619,10 +625,11 @@ Public Class frmMain
 
         Dim BrowseKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\QualaRex\JalnoZo\" & KeyValue & "\Output\", True)
         If IsNothing(BrowseKey) Then
-            Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\QualaRex\JalnoZo\" & KeyValue & "\Output\")
+            Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\QualaRex\JalnoZo\" & KeyValue & "\Output\").Close()
             BrowseKey = Registry.LocalMachine.OpenSubKey("Software\QualaRex\JalnoZo\" & KeyValue & "\Output\", True)
         End If
         BrowseKey.SetValue("Value", txtOutputDir.Text)
+        BrowseKey.Close()
     End Sub
 
 

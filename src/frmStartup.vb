@@ -180,6 +180,7 @@ Public Class frmStartup
         Dim help As Form
         help = New frmHelp
         help.ShowDialog()
+        help.Dispose()
     End Sub
 
 End Class
