@@ -54,7 +54,7 @@ Public Class AppDB
     ''' <summary>
     ''' The new value reaches a connection only when InitializeConnection next runs.
     ''' </summary>
-    Public WriteOnly Property ConnetionString() As String
+    Public WriteOnly Property ConnectionString() As String
         Set(ByVal Value As String)
             m_strConnectionString = Value
         End Set

@@ -29,7 +29,7 @@ Public Class StoreProcedure
         Me.UpdateOnTimeStamp = UpdateOnTimeStamp
         ' Catalog and connection string are used only by DB for the join column lookups in
         ' SelectColumns.
-        DB.ConnetionString = ConnectionString
+        DB.ConnectionString = ConnectionString
         DB.SetCatalog = Catalog
         Me.SPPrefix = SPPrefix
     End Sub
@@ -119,7 +119,7 @@ Public Class StoreProcedure
         ' GO ends the batch; CREATE PROCEDURE must be the only statement in its batch, so the
         ' GRANT has to follow it.
         sb.Append("GO" & vbNewLine & vbNewLine)
-        sb.Append(GrantExececute("Insert" & tblname, User))
+        sb.Append(GrantExecute("Insert" & tblname, User))
         Return sb
     End Function
 
@@ -131,7 +131,7 @@ Public Class StoreProcedure
         sb.Append(SelectColumns)
         sb.Append("FROM [" & SchemaName & "].[" & tblname & "]" & vbNewLine & vbNewLine)
         sb.Append("GO" & vbNewLine & vbNewLine)
-        sb.Append(GrantExececute("Get" & tblname, User))
+        sb.Append(GrantExecute("Get" & tblname, User))
         Dim drTemp As DataRow
         Dim pkeys As String = Nothing
         For Each drTemp In dtPKeys.Rows
@@ -179,7 +179,7 @@ Public Class StoreProcedure
                 End If
             Next
             sb.Append("GO" & vbNewLine & vbNewLine)
-            sb.Append(GrantExececute("Get" & tblname & "_" & pkeys, User))
+            sb.Append(GrantExecute("Get" & tblname & "_" & pkeys, User))
         End If
         Dim dvFK As New DataView(dtFKeys)
         Dim dvPK As DataView
@@ -207,7 +207,7 @@ Public Class StoreProcedure
                     sb.Append("FROM [" & SchemaName & "].[" & tblname & "]" & vbNewLine)
                     sb.Append("WHERE [" & CStr(dvTemp2(0).Item("NAME")) & "]=@" & CStr(dvTemp2(0).Item("NAME")).Replace(" ", "") & vbNewLine)
                     sb.Append("GO" & vbNewLine & vbNewLine)
-                    sb.Append(GrantExececute("Get" & tblname & "_" & CStr(dvFK(row2)("FK_COLUMN_NAME")).Replace(" ", ""), User))
+                    sb.Append(GrantExecute("Get" & tblname & "_" & CStr(dvFK(row2)("FK_COLUMN_NAME")).Replace(" ", ""), User))
                 End If
             Next
         End If
@@ -330,7 +330,7 @@ Public Class StoreProcedure
             End If
             sb.Append(vbNewLine)
             sb.Append("GO" & vbNewLine & vbNewLine)
-            sb.Append(GrantExececute("Update" & tblname & pks, User))
+            sb.Append(GrantExecute("Update" & tblname & pks, User))
             Return sb
         End If
         Return sb
@@ -380,7 +380,7 @@ Public Class StoreProcedure
             Next
 
             sb.Append("GO" & vbNewLine & vbNewLine)
-            sb.Append(GrantExececute("Delete" & tblname & pks, User))
+            sb.Append(GrantExecute("Delete" & tblname & pks, User))
             Return sb
         End If
         Return sb
@@ -430,7 +430,7 @@ Public Class StoreProcedure
         End If
     End Function
 
-    Public Function GrantExececute(ByVal sp As String, ByVal User As String) As System.Text.StringBuilder
+    Public Function GrantExecute(ByVal sp As String, ByVal User As String) As System.Text.StringBuilder
         Dim sb As New System.Text.StringBuilder
         ' Truncation matches CreateSP, so the grant names the same procedure that was created.
         If Len(sp) > 128 Then sp = Left(sp, 128)

@@ -112,7 +112,7 @@ Public Class frmMain
         Set(ByVal Value As String)
             m_ConnectionString = Value
 
-            DB.ConnetionString = m_ConnectionString
+            DB.ConnectionString = m_ConnectionString
             Dim dt As DataTable = DB.GetCatalogs()
             ' A blank first row lets the list start on an empty entry rather than on the first
             ' real database.
