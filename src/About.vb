@@ -14,26 +14,24 @@ Public Class About
 
     Dim Globals As New Globals
 
-    Private Sub Register_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub About_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim strVersion As String
-        Dim lYourOldKey, lyourDate, lYourActivation, lYourRegistration As RegistryKey
+        Dim VersionKey, ActivationDate As RegistryKey
 
         strVersion = Application.ProductVersion
         strVersion = strVersion.Substring(0, strVersion.IndexOf(".")) + ".0"
         ' OpenSubKey returns Nothing when the key is absent, and its first use inside the Try then
         ' drops to the Catch message.
-        lYourOldKey = Registry.LocalMachine.OpenSubKey("Software\QualaRex\JalnoZo\" + strVersion, False)
+        VersionKey = Registry.LocalMachine.OpenSubKey("Software\QualaRex\JalnoZo\" + strVersion, False)
         Try
-            lYourRegistration = lYourOldKey.OpenSubKey("Registration", False)
-            lYourActivation = lYourOldKey.OpenSubKey("Activation", False)
-            lyourDate = lYourOldKey.OpenSubKey("ActivationDate", False)
+            ActivationDate = VersionKey.OpenSubKey("ActivationDate", False)
 
             lblMessage.Text = Application.ProductName.ToString & " - " & Application.ProductVersion & vbCrLf
             lblMessage.Text &= vbCrLf
             ' The date is read only for registered copies; a missing ActivationDate key also ends
             ' in the Catch.
             If Globals.IsRegistered = True Then
-                lblMessage.Text &= "Registered on " & lyourDate.GetValue("Value").ToString
+                lblMessage.Text &= "Registered on " & ActivationDate.GetValue("Value").ToString
                 lblMessage.Text &= vbCrLf
             Else
                 lblMessage.Text &= "UN-REGISTERED!" & vbCrLf & "Register via Menu Help/Register!"

@@ -150,40 +150,40 @@ Public Class AppDB
         ByVal strDatabase As String) As ArrayList
 
 
-        Dim m_lstTableNames As New ArrayList
-        Dim m_strConn As String
+        Dim lstTableNames As New ArrayList
+        Dim strConn As String
         Dim objOleDbConn As OleDbConnection
 
         '------ Create the Oledb connection 
-        m_strConn = "Provider=SQLOLEDB;" & _
+        strConn = "Provider=SQLOLEDB;" & _
                         "Data Source=" & strServer & ";" & _
                         "Initial Catalog=" & strDatabase & ";" & _
                         "User ID=" & strUser & ";" & _
                         "Password=" & strPwd & ";"
         '------ Open a connection to the SOURCE DB
-        objOleDbConn = New OleDbConnection(m_strConn)
+        objOleDbConn = New OleDbConnection(strConn)
         '------ Retrieve the provider's list of tables    
         Try
             objOleDbConn.Open()
 
             'We can't gain access to the database schema tables using the 
             'dataset as it is processed in memory and not from the DB itself; thus...
-            Dim m_dtSchemaTable As DataTable = objOleDbConn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
+            Dim dtSchemaTable As DataTable = objOleDbConn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
 
 
             'Next, retrieve the schema for the TABLES collection
-            Dim m_dtTables As DataTable = objOleDbConn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {})
+            Dim dtTables As DataTable = objOleDbConn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {})
             objOleDbConn.Close()
 
             '------ Load the TableName property of the tables collection
-            For Each r As DataRow In m_dtSchemaTable.Rows
+            For Each r As DataRow In dtSchemaTable.Rows
                 ' Names are added as the raw row values (Object), not converted to String.
-                m_lstTableNames.Add(r("TABLE_NAME"))
+                lstTableNames.Add(r("TABLE_NAME"))
             Next
         Catch ex As OleDbException
             Throw ex
         End Try
-        Return m_lstTableNames
+        Return lstTableNames
 
     End Function
 
@@ -626,11 +626,11 @@ Public Class AppDB
 
         Dim bOpen As Boolean = False
 
-        Dim m_objConn As OleDbConnection = New OleDbConnection(m_strConnectionString)
+        Dim objConn As OleDbConnection = New OleDbConnection(m_strConnectionString)
 
         Try
-            m_objConn.Open()
-            If m_objConn.State = ConnectionState.Open Then
+            objConn.Open()
+            If objConn.State = ConnectionState.Open Then
                 bOpen = True
             Else
                 bOpen = False
@@ -638,7 +638,7 @@ Public Class AppDB
         Catch ex As OleDbException
             Throw ex
         Finally
-            m_objConn.Close()
+            objConn.Close()
         End Try
 
         Return bOpen

@@ -288,7 +288,7 @@ Public Class frmMain
         SPCount = 0
 
         Dim Index As Integer
-        Dim Table As String
+        Dim Schema As String
 
         Dim SC As StringBuilder
         Dim SCC As StringBuilder
@@ -327,8 +327,7 @@ Public Class frmMain
 
         For Each Index In lstTables.CheckedIndices
             ProgressBar.PerformStep()
-            ' Table holds the schema and TableName holds the table name.
-            Table = lstTables.Items(Index).SubItems(1).Text
+            Schema = lstTables.Items(Index).SubItems(1).Text
             Dim TableName As String = lstTables.Items(Index).SubItems(2).Text
             Try
                 PrimaryKeys = DB.GetPrimaryKeys(TableName)
@@ -355,7 +354,7 @@ Public Class frmMain
                 Continue For
             End Try
 
-            Dim SP As New StoreProcedure(cmbCatalogs.SelectedValue, m_ConnectionString, Table, TableName, PrimaryKeys, ForeignKeys, Columns, Me.cmbUsers.Text, UpdateOnTimeStamp, txtSPPrefix.Text)
+            Dim SP As New StoreProcedure(cmbCatalogs.SelectedValue, m_ConnectionString, Schema, TableName, PrimaryKeys, ForeignKeys, Columns, Me.cmbUsers.Text, UpdateOnTimeStamp, txtSPPrefix.Text)
 
 
             If Me.chkbSelect.Checked = True Then
@@ -381,7 +380,7 @@ Public Class frmMain
             If Me.chkbClassYes.Checked Then
 
                 SCC = New StringBuilder
-                Dim [Class] As New ClassObject(Table, TableName, PrimaryKeys, ForeignKeys, Columns, SPCount, Me.cmbUsers.Text, UpdateOnTimeStamp, txtSPPrefix.Text)
+                Dim [Class] As New ClassObject(Schema, TableName, PrimaryKeys, ForeignKeys, Columns, SPCount, Me.cmbUsers.Text, UpdateOnTimeStamp, txtSPPrefix.Text)
 
                 SCC.Append([Class].ScriptClassHeader)
                 SCC.Append([Class].ScriptClass(ClassObject.ClassType.SelectGet))
