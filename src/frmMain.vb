@@ -25,7 +25,6 @@ Public Class frmMain
     Private Columns As DataTable
     Dim SPCount As Integer
     Private UpdateOnTimeStamp As Boolean = False
-    Dim Register As New frmRegister
     Dim Globals As New Globals
     Dim IsRegistered As Boolean = False
     Dim GoodNorthwind As Boolean = True
@@ -191,7 +190,6 @@ Public Class frmMain
         dv.Sort = "TABLE_NAME DESC"
         Dim i As Integer
 
-        Dim iTableCount As Integer = Globals.DemoTableCount
         For i = 0 To dv.Count - 1
             Dim lvi As New ListViewItem
             Dim BackColor As Color = Color.LightGray

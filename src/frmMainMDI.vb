@@ -65,11 +65,11 @@ Public Class frmMainMDI
     ''' </summary>
     Private Sub MainMDI_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         If VisitComments = True Then
-            Dim frmCommentsForm As System.Windows.Forms.Form = New frmComments
+            Dim frmCommentsForm As New frmComments
             Me.Hide()
             VisitComments = False
             e.Cancel = True
-            CType(frmCommentsForm, JalnoZo.frmComments).frmMainMDI = Me
+            frmCommentsForm.frmMainMDI = Me
             frmCommentsForm.ShowDialog()
         Else
             ' StartupForm must have been set before the window closes; closing here also closes

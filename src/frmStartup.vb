@@ -16,7 +16,6 @@ Public Class frmStartup
         ' boxes.
         rdoWindows.Checked = True
         rdoSQL.Checked = False
-        Dim f As New frmRegister
 
         btnRegister.Visible = True
         ' When unregistered the yellow button stays visible but disabled.
@@ -109,11 +108,10 @@ Public Class frmStartup
                     'this is coming from startup (not from login)
                     Dim frm As New frmMain
                     frm.ConnectionString = db.GetConnectionString
-                    Dim f As Form
-                    f = New frmMainMDI
+                    Dim f As New frmMainMDI
                     f.IsMdiContainer = True
                     frm.MdiParent = f
-                    CType(f, frmMainMDI).StartupForm = Me
+                    f.StartupForm = Me
                     'need to set MdiParent for the form before showing
                     f.Show()
                     frm.Show()
