@@ -139,13 +139,13 @@ Public Class ClassObject
             Case ClassObject.ClassType.Insert
                 ' DataObjectMethod marks the generated method so data-source designers can list it
                 ' under insert, update, select or delete.
-                ClassDesc.Append("<System.ComponentModel.DataObjectMethod(ComponentModel.DataObjectMethodType.Insert)> _" & Chr(13) & Chr(10))
+                ClassDesc.Append("<System.ComponentModel.DataObjectMethod(ComponentModel.DataObjectMethodType.Insert)> _" & vbCrLf)
             Case ClassObject.ClassType.Update
-                ClassDesc.Append("<System.ComponentModel.DataObjectMethod(ComponentModel.DataObjectMethodType.Update)> _" & Chr(13) & Chr(10))
+                ClassDesc.Append("<System.ComponentModel.DataObjectMethod(ComponentModel.DataObjectMethodType.Update)> _" & vbCrLf)
             Case ClassObject.ClassType.SelectGet
-                ClassDesc.Append("<System.ComponentModel.DataObjectMethod(ComponentModel.DataObjectMethodType.Select)> _" & Chr(13) & Chr(10))
+                ClassDesc.Append("<System.ComponentModel.DataObjectMethod(ComponentModel.DataObjectMethodType.Select)> _" & vbCrLf)
             Case ClassObject.ClassType.Delete
-                ClassDesc.Append("<System.ComponentModel.DataObjectMethod(ComponentModel.DataObjectMethodType.Delete)> _" & Chr(13) & Chr(10))
+                ClassDesc.Append("<System.ComponentModel.DataObjectMethod(ComponentModel.DataObjectMethodType.Delete)> _" & vbCrLf)
         End Select
 
         ClassDesc.Append(vbTab & "Public Overloads Function " & Name & "(")
@@ -195,7 +195,7 @@ Public Class ClassObject
                     Else
                         ' A continuation underscore plus three tabs puts each further parameter on
                         ' its own line.
-                        ClassDesc.Append(", _" & Chr(13) & Chr(10))
+                        ClassDesc.Append(", _" & vbCrLf)
                         ClassDesc.Append(ControlChars.Tab, 3)
                         ClassDesc.Append("ByVal " & FieldName & " As " & ChangeType(CStr(dr(i)("TYPE"))))
                     End If
@@ -205,7 +205,7 @@ Public Class ClassObject
                     ClassDesc.Append("ByVal " & FieldName & " As " & ChangeType(CStr(dr(i)("TYPE"))))
                     bStart = False
                 Else
-                    ClassDesc.Append(", _" & Chr(13) & Chr(10))
+                    ClassDesc.Append(", _" & vbCrLf)
                     ClassDesc.Append(ControlChars.Tab, 3)
                     ClassDesc.Append("ByVal " & FieldName & " As " & ChangeType(CStr(dr(i)("TYPE"))))
                 End If
@@ -217,9 +217,9 @@ Public Class ClassObject
             ' Insert, update and delete return Integer. Select returns a DataTable.
             Case ClassObject.ClassType.Insert, ClassObject.ClassType.Update, ClassObject.ClassType.Delete
                 ' set return type (an error code or keyvalue is returned by all functions)
-                ClassDesc.Append(") AS Integer" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+                ClassDesc.Append(") AS Integer" & vbCrLf & vbCrLf)
             Case ClassObject.ClassType.SelectGet
-                ClassDesc.Append(") AS DataTable" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+                ClassDesc.Append(") AS DataTable" & vbCrLf & vbCrLf)
         End Select
 
         'Add sp parms code
@@ -230,7 +230,7 @@ Public Class ClassObject
             ' start of each call stops parameters from a previous call from piling up.
             If i = 0 Then
                 ' clear the parms at the first loop
-                ClassDesc.Append(vbTab & vbTab & "objParms.Clear()" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+                ClassDesc.Append(vbTab & vbTab & "objParms.Clear()" & vbCrLf & vbCrLf)
             End If
             ' On insert, an AUTOVAL column becomes an output parameter and its name is remembered
             ' so the footer can return its value. If several columns are AUTOVAL, the last one
@@ -283,7 +283,7 @@ Public Class ClassObject
         ' Comparing with Nothing is false for both Nothing and "", so a table without primary keys
         ' gets a comment instead of a function.
         If strPKeys <> Nothing Then
-            ClassDesc.Append("<System.ComponentModel.DataObjectMethod(ComponentModel.DataObjectMethodType.Delete)> _" & Chr(13) & Chr(10))
+            ClassDesc.Append("<System.ComponentModel.DataObjectMethod(ComponentModel.DataObjectMethodType.Delete)> _" & vbCrLf)
             ClassDesc.Append(vbTab & "Public Overloads Function " & name & strPKeys & "(")
 
             For i = 0 To dtPKeys.Rows.Count - 1
@@ -298,13 +298,13 @@ Public Class ClassObject
                         ClassDesc.Append("ByVal " & strCol & " As " & ChangeType(CStr(dr(0)("TYPE"))))
                         bStart = False
                     Else
-                        ClassDesc.Append(", _" & Chr(13) & Chr(10))
+                        ClassDesc.Append(", _" & vbCrLf)
                         ClassDesc.Append(ControlChars.Tab, 3)
                         ClassDesc.Append("ByVal " & strCol & " As " & ChangeType(CStr(dr(0)("TYPE"))))
                     End If
                 End If
             Next
-            ClassDesc.Append(") AS Integer" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+            ClassDesc.Append(") AS Integer" & vbCrLf & vbCrLf)
 
             'Add sp parms code
             ' default bstart
@@ -312,7 +312,7 @@ Public Class ClassObject
             For i = 0 To dtPKeys.Rows.Count - 1
                 If i = 0 Then
                     ' clear the parms at the first loop
-                    ClassDesc.Append(vbTab & vbTab & "objParms.Clear()" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+                    ClassDesc.Append(vbTab & vbTab & "objParms.Clear()" & vbCrLf & vbCrLf)
                 End If
                 dr = New DataView(dtColumns)
                 dr.RowFilter = ("NAME = '" & CStr(dtPKeys.Rows(i)("COLUMN_NAME")) & "'")
@@ -334,7 +334,7 @@ Public Class ClassObject
             ClassDesc.Append(ScriptFunctionFooter(Me.SchemaName, name & strPKeys, False, "0", ClassObject.ClassType.Delete, True))
 
         Else
-            ClassDesc.Append("' No Primary key on table, unable to create Delete SP or Delete Functions" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+            ClassDesc.Append("' No Primary key on table, unable to create Delete SP or Delete Functions" & vbCrLf & vbCrLf)
 
         End If
 
@@ -357,12 +357,12 @@ Public Class ClassObject
         ' schema and the dot. For example, "dbo" plus prefix "usp_" plus a 130-character name is
         ' 138 long and is cut to 128. The full name is kept as a comment in the generated code.
         If Len(strspname) > 128 Then
-            ClassDesc.Append(vbTab & "'Procedure name longer than 128 characters, name truncated" & Chr(13) & Chr(10))
-            ClassDesc.Append(vbTab & "'" & strspname & Chr(13) & Chr(10))
+            ClassDesc.Append(vbTab & "'Procedure name longer than 128 characters, name truncated" & vbCrLf)
+            ClassDesc.Append(vbTab & "'" & strspname & vbCrLf)
             strspname = Left(strspname, 128)
         End If
 
-        ClassDesc.Append(vbTab & vbTab & "Try" & Chr(13) & Chr(10))
+        ClassDesc.Append(vbTab & vbTab & "Try" & vbCrLf)
 
         Select Case Type
             Case ClassObject.ClassType.Insert, ClassObject.ClassType.Update, ClassObject.ClassType.Delete
@@ -382,23 +382,23 @@ Public Class ClassObject
         ' The command, and with it the parameter collection, is passed only when the function has
         ' columns. A NOCOLS select calls the procedure by name alone.
         If Parms = True Then
-            ClassDesc.Append("""" & strspname & """,objCommand)" & Chr(13) & Chr(10))
+            ClassDesc.Append("""" & strspname & """,objCommand)" & vbCrLf)
         Else
-            ClassDesc.Append("""" & strspname & """)" & Chr(13) & Chr(10))
+            ClassDesc.Append("""" & strspname & """)" & vbCrLf)
 
         End If
 
         If NeedReturn = True Then
             ' The "@" name must match the ParameterName written by AddParm. Both strip spaces from
             ' the column name the same way.
-            ClassDesc.Append(vbTab & vbTab & vbTab & "Return Ctype(objParms(""@" & ReturnParm & """).Value, VariantType)" & Chr(13) & Chr(10))
+            ClassDesc.Append(vbTab & vbTab & vbTab & "Return Ctype(objParms(""@" & ReturnParm & """).Value, VariantType)" & vbCrLf)
 
         End If
-        ClassDesc.Append(vbTab & vbTab & "Catch ex As System.Exception" & Chr(13) & Chr(10))
-        ClassDesc.Append(vbTab & vbTab & vbTab & "Throw ex" & Chr(13) & Chr(10))
-        ClassDesc.Append(vbTab & vbTab & "End Try" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+        ClassDesc.Append(vbTab & vbTab & "Catch ex As System.Exception" & vbCrLf)
+        ClassDesc.Append(vbTab & vbTab & vbTab & "Throw ex" & vbCrLf)
+        ClassDesc.Append(vbTab & vbTab & "End Try" & vbCrLf & vbCrLf)
 
-        ClassDesc.Append(vbTab & "End Function" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+        ClassDesc.Append(vbTab & "End Function" & vbCrLf & vbCrLf)
 
         Return ClassDesc
 
@@ -489,16 +489,16 @@ Public Class ClassObject
         Dim Direct As String
         Dim ClassDesc As New StringBuilder
 
-        ClassDesc.Append(vbTab & vbTab & "Parm = New SqlParameter" & Chr(13) & Chr(10))
-        ClassDesc.Append(vbTab & vbTab & "Parm.ParameterName = ""@" & parm & """" & Chr(13) & Chr(10))
-        ClassDesc.Append(vbTab & vbTab & "Parm.SqlDbType = SqlDbType." & ChangeTypeToSQLDbType(type) & Chr(13) & Chr(10))
+        ClassDesc.Append(vbTab & vbTab & "Parm = New SqlParameter" & vbCrLf)
+        ClassDesc.Append(vbTab & vbTab & "Parm.ParameterName = ""@" & parm & """" & vbCrLf)
+        ClassDesc.Append(vbTab & vbTab & "Parm.SqlDbType = SqlDbType." & ChangeTypeToSQLDbType(type) & vbCrLf)
 
         Select Case type.ToUpper
             ' Only char and binary types need an explicit Size. Other types take their size from
             ' the type itself.
             Case "BINARY", "VARBINARY", "CHAR", "NCHAR", "VARCHAR", "NVARCHAR"
                 ' adds a size to the sqlparameter if field is of type bianry char or varchar
-                ClassDesc.Append(vbTab & vbTab & "Parm.Size = " & Size.ToString & Chr(13) & Chr(10))
+                ClassDesc.Append(vbTab & vbTab & "Parm.Size = " & Size.ToString & vbCrLf)
             Case Else
                 'do nothing
         End Select
@@ -506,7 +506,7 @@ Public Class ClassObject
         ' to ParameterDirection by name.
         Direct = [Enum].GetName(GetType(System.Data.ParameterDirection), Direction)
 
-        ClassDesc.Append(vbTab & vbTab & "Parm.Direction = ParameterDirection." & Direct & Chr(13) & Chr(10))
+        ClassDesc.Append(vbTab & vbTab & "Parm.Direction = ParameterDirection." & Direct & vbCrLf)
         parm = CleanName(parm)
         Select Case Direct.ToUpper
             Case "INPUT", "INPUTOUTPUT"
@@ -515,16 +515,16 @@ Public Class ClassObject
                     ' TEXT and NTEXT arguments are typed as StringBuilder by ChangeType, so they
                     ' are converted to String for the value.
                     Case "TEXT", "NTEXT"
-                        ClassDesc.Append(vbTab & vbTab & "parm.Value = " & parm & ".ToString" & Chr(13) & Chr(10))
+                        ClassDesc.Append(vbTab & vbTab & "parm.Value = " & parm & ".ToString" & vbCrLf)
                     Case Else
-                        ClassDesc.Append(vbTab & vbTab & "parm.Value = " & parm & Chr(13) & Chr(10))
+                        ClassDesc.Append(vbTab & vbTab & "parm.Value = " & parm & vbCrLf)
                 End Select
             ' Output parameters get no value, only a blank line.
             Case Else
-                ClassDesc.Append(Chr(13) & Chr(10))
+                ClassDesc.Append(vbCrLf)
         End Select
 
-        ClassDesc.Append(vbTab & vbTab & "objParms.Add(Parm)" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+        ClassDesc.Append(vbTab & vbTab & "objParms.Add(Parm)" & vbCrLf & vbCrLf)
 
         Return ClassDesc
 
@@ -539,23 +539,23 @@ Public Class ClassObject
 
 
         ClassDesc.Append("'Scripted using JalnoZo " & [global].HomePage & " " & Date.Now.ToString & vbCrLf)
-        ClassDesc.Append("Imports System.Data.SqlClient" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+        ClassDesc.Append("Imports System.Data.SqlClient" & vbCrLf & vbCrLf)
         ' DataObject marks the generated class as a data object that data-source designers can
         ' discover.
-        ClassDesc.Append("<System.ComponentModel.DataObject()> _" & Chr(13) & Chr(10))
-        ClassDesc.Append("Public Class [" & Me.tblname & "]" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+        ClassDesc.Append("<System.ComponentModel.DataObject()> _" & vbCrLf)
+        ClassDesc.Append("Public Class [" & Me.tblname & "]" & vbCrLf & vbCrLf)
         ' Every method of one generated instance shares this helper, the command and the parameter
         ' collection.
-        ClassDesc.Append(vbTab & "Private objSQLServer As New SQLserver" & Chr(13) & Chr(10))
-        ClassDesc.Append(vbTab & "Private objCommand As New SqlCommand" & Chr(13) & Chr(10))
-        ClassDesc.Append(vbTab & "Private Parm As SqlParameter" & Chr(13) & Chr(10))
+        ClassDesc.Append(vbTab & "Private objSQLServer As New SQLserver" & vbCrLf)
+        ClassDesc.Append(vbTab & "Private objCommand As New SqlCommand" & vbCrLf)
+        ClassDesc.Append(vbTab & "Private Parm As SqlParameter" & vbCrLf)
         ' objParms is the command's own Parameters collection, so parameters added to it travel
         ' with objCommand in the footer call.
-        ClassDesc.Append(vbTab & "Private objParms As SqlParameterCollection = CType(objCommand.Parameters, SqlParameterCollection)" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
-        ClassDesc.Append(vbTab & "Public Sub SetConnection(ByVal Connection As System.Data.SqlClient.SqlConnection, ByVal Transaction As System.Data.SqlClient.SqlTransaction)" & Chr(13) & Chr(10))
-        ClassDesc.Append(vbTab & "objCommand.Connection = Connection" & Chr(13) & Chr(10))
-        ClassDesc.Append(vbTab & "objCommand.Transaction = Transaction" & Chr(13) & Chr(10))
-        ClassDesc.Append(vbTab & "End Sub" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+        ClassDesc.Append(vbTab & "Private objParms As SqlParameterCollection = CType(objCommand.Parameters, SqlParameterCollection)" & vbCrLf & vbCrLf)
+        ClassDesc.Append(vbTab & "Public Sub SetConnection(ByVal Connection As System.Data.SqlClient.SqlConnection, ByVal Transaction As System.Data.SqlClient.SqlTransaction)" & vbCrLf)
+        ClassDesc.Append(vbTab & "objCommand.Connection = Connection" & vbCrLf)
+        ClassDesc.Append(vbTab & "objCommand.Transaction = Transaction" & vbCrLf)
+        ClassDesc.Append(vbTab & "End Sub" & vbCrLf & vbCrLf)
 
         Return ClassDesc
 
@@ -564,7 +564,7 @@ Public Class ClassObject
     Public Function ScriptClassFooter() As StringBuilder
 
         Dim ClassDesc As New StringBuilder
-        ClassDesc.Append("End Class" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+        ClassDesc.Append("End Class" & vbCrLf & vbCrLf)
 
         Return ClassDesc
 

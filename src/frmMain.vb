@@ -241,20 +241,19 @@ Public Class frmMain
     Private Sub btnRun_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRun.Click
 
         If Me.chkbClassYes.Checked = False And Me.chkbInsert.Checked = False And Me.chkbSelect.Checked = False And Me.chkbUpdate.Checked = False And Me.chkbDelete.Checked = False Then
-            MsgBox("You must select Create Class or at least one type of SP!", 0, "Warning!")
+            MsgBox("You must select Create Class or at least one type of SP!", MsgBoxStyle.OkOnly, "Warning!")
             Exit Sub
         End If
 
-        ' MsgBox style 1 is OK/Cancel. OK continues without a grantee, and only Cancel stops the
-        ' run.
+        ' OK continues without a grantee, and only Cancel stops the run.
         If Me.cmbUsers.Text = Nothing And (Me.chkbInsert.Checked = True Or Me.chkbSelect.Checked = True Or Me.chkbUpdate.Checked = True Or Me.chkbDelete.Checked = True) Then
-            If MsgBox("User Not Selected to Grant Execute Permissions to!", 1, "Warning!") = MsgBoxResult.Cancel Then
+            If MsgBox("User Not Selected to Grant Execute Permissions to!", MsgBoxStyle.OkCancel, "Warning!") = MsgBoxResult.Cancel Then
                 Exit Sub
             End If
         End If
 
         If Me.lstTables.CheckedIndices.Count = 0 Then
-            MsgBox("You must select at least one table!", 0, "Warning!")
+            MsgBox("You must select at least one table!", MsgBoxStyle.OkOnly, "Warning!")
             Exit Sub
         End If
 
