@@ -9,15 +9,15 @@ Public Class ClassObject
 
     Private SchemaName As String
     Private tblname As String
-    Private dtPKeys As datatable
-    Private dtFKeys As datatable
-    Private dtColumns As datatable
+    Private dtPKeys As DataTable
+    Private dtFKeys As DataTable
+    Private dtColumns As DataTable
     Private SPCount As Integer
     Private User As String
     Private UpdateOnTimeStamp As Boolean
     Private SPPrefix As String
 
-    Sub New(ByVal SchemaName As String, ByRef tblname As String, ByRef dtPKeys As datatable, ByRef dtFKeys As datatable, ByRef dtColumns As datatable, ByRef SPCount As Integer, ByRef User As String, ByVal UpdateOnTimeStamp As Boolean, ByVal SPPrefix As String)
+    Sub New(ByVal SchemaName As String, ByRef tblname As String, ByRef dtPKeys As DataTable, ByRef dtFKeys As DataTable, ByRef dtColumns As DataTable, ByRef SPCount As Integer, ByRef User As String, ByVal UpdateOnTimeStamp As Boolean, ByVal SPPrefix As String)
 
         Me.SchemaName = SchemaName
         Me.tblname = tblname
@@ -65,17 +65,17 @@ Public Class ClassObject
 
             Case ClassObject.ClassType.Update
                 ' get the list of primary keys
-                strpKeys = Nothing
+                strPKeys = Nothing
                 For Each PKeys In dtPKeys.Rows
                     ' The key names are appended to the method name. For example, table Orders
                     ' with keys OrderId and LineNo gives "UpdateOrders_OrderId_LineNo".
-                    strpKeys &= "_" & CStr(PKeys("COLUMN_NAME")).Replace(" ", "")
+                    strPKeys &= "_" & CStr(PKeys("COLUMN_NAME")).Replace(" ", "")
 
                 Next
 
                 ClassText.Append("#Region ""Update""" & ControlChars.NewLine & ControlChars.NewLine)
 
-                ClassText.Append(ScriptFunction("Update" & tblname & strpKeys, ClassObject.ClassType.Update, ""))
+                ClassText.Append(ScriptFunction("Update" & tblname & strPKeys, ClassObject.ClassType.Update, ""))
 
                 ClassText.Append("#End Region" & ControlChars.NewLine & ControlChars.NewLine)
 
@@ -249,10 +249,10 @@ Public Class ClassObject
         'add function footer code
         If dr.Count > 0 Then
 
-            ClassDesc.Append(ScriptFunctionFooter(Me.SchemaName, Name, bNeedReturn, strReturnparm, type, True))
+            ClassDesc.Append(ScriptFunctionFooter(Me.SchemaName, Name, bNeedReturn, strReturnParm, type, True))
 
         Else
-            ClassDesc.Append(ScriptFunctionFooter(Me.SchemaName, Name, bNeedReturn, strReturnparm, type, False))
+            ClassDesc.Append(ScriptFunctionFooter(Me.SchemaName, Name, bNeedReturn, strReturnParm, type, False))
         End If
 
         Return ClassDesc
